@@ -75,6 +75,8 @@ Partial Public Class Report
 
         ReportPgVwr.DocScaleTrans.ScaleX = 1    'Used to set value back to 1 after new file is loaded
         ReportPgVwr.DocScaleTrans.ScaleY = 1
+        ReportPgVwr.CurrentZoom = 100
+        ReportPgVwr.ZoomTextBlock.Text = "100%"
 
     End Sub
 
@@ -106,6 +108,8 @@ Partial Public Class Report
 
             ReportPgVwr.DocScaleTrans.ScaleX = 1    'Used to set scale value back to 1 after new file is loaded
             ReportPgVwr.DocScaleTrans.ScaleY = 1
+            ReportPgVwr.CurrentZoom = 100
+            ReportPgVwr.ZoomTextBlock.Text = "100%"
 
         Catch exc As System.Windows.Markup.XamlParseException
             MessageBox.Show(exc.Message)
@@ -182,6 +186,8 @@ Partial Public Class Report
         Dim Doc As FlowDocument = Windows.Markup.XamlReader.Load(New Xml.XmlTextReader(New IO.StringReader(RptDoc)))
 
         Me.ReportFlowPgViewer.Document = CType(Doc, System.Windows.Documents.FlowDocument)
+
+        Me.CurrentPage = 1
 
     End Sub
 
