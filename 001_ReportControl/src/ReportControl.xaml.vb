@@ -29,13 +29,9 @@ Partial Public Class Report
         'StackPanel Correction used to set the correct centerX+Y factor to center the pages when zoomed in or out
 
 
-        Dim Tmp1 As Double = ReportCanvas.Width / 2
-        Dim Tmp2 As Double = ReportCanvas.Height / 2
-
-
         ReportPgVwrGrid.RenderTransform = DocScaleTrans
-        DocScaleTrans.CenterX = Tmp1
-        DocScaleTrans.CenterY = Tmp2
+        DocScaleTrans.CenterX = ReportCanvas.Width / 2
+        DocScaleTrans.CenterY = ReportCanvas.Height / 2
     End Sub
 
     'Notifies what the page width is after the control has resized or a positional change has occured
@@ -102,7 +98,7 @@ Partial Public Class Report
         Try
             Dim RptDoc As FlowDocument = Windows.Markup.XamlReader.Load(New Xml.XmlTextReader(New IO.StringReader(XmlStrm)))
 
-            ReportPgVwr.ReportFlowPgViewer.Document = CType(RptDoc, System.Windows.Documents.FlowDocument)
+            ReportPgVwr.ReportFlowPgViewer.Document = RptDoc
 
             ReportPgVwr.CurrentPage = 1
 
@@ -185,7 +181,7 @@ Partial Public Class Report
 
         Dim Doc As FlowDocument = Windows.Markup.XamlReader.Load(New Xml.XmlTextReader(New IO.StringReader(RptDoc)))
 
-        Me.ReportFlowPgViewer.Document = CType(Doc, System.Windows.Documents.FlowDocument)
+        Me.ReportFlowPgViewer.Document = Doc
 
         Me.CurrentPage = 1
 
@@ -193,7 +189,7 @@ Partial Public Class Report
 
 
     'Sub to set the Page TextBox and to show that page is currently selected
-    Private Sub PageSelectionSelectionText()
+    Private Sub PageSelectionText()
 
         PagesTextBlock.Text = CurrentPage.ToString & " / " & PageCount.ToString
 
@@ -207,7 +203,7 @@ Partial Public Class Report
             ReportFlowPgViewer.FirstPage()
             CurrentPage = 1
 
-            PageSelectionSelectionText()
+            PageSelectionText()
 
         Else
 
@@ -223,7 +219,7 @@ Partial Public Class Report
             ReportFlowPgViewer.LastPage()
             CurrentPage = PageCount
 
-            PageSelectionSelectionText()
+            PageSelectionText()
 
         Else
 
@@ -239,7 +235,7 @@ Partial Public Class Report
             ReportFlowPgViewer.NextPage()
             CurrentPage = CurrentPage + 1
 
-            PageSelectionSelectionText()
+            PageSelectionText()
 
         Else
 
@@ -254,7 +250,7 @@ Partial Public Class Report
             ReportFlowPgViewer.PreviousPage()
             CurrentPage = CurrentPage - 1
 
-            PageSelectionSelectionText()
+            PageSelectionText()
 
         Else
 
@@ -305,7 +301,7 @@ Partial Public Class Report
 
         If ReportFlowPgViewer.PageCount > 0 Then
             PageCount = ReportFlowPgViewer.PageCount
-            PageSelectionSelectionText()
+            PageSelectionText()
         Else
 
         End If
