@@ -21,9 +21,9 @@ Partial Public Class Window1
 
         ' Column order ID, Product, Type must match the row(0), row(1), row(2) indexes used in the
         ' report rows.
-        Dim ID As DataColumn = dt.Columns.Add("ID", GetType(Integer))
+        dt.Columns.Add("ID", GetType(Integer))
         dt.Columns.Add("Product", GetType(String))
-        Dim Type As DataColumn = dt.Columns.Add("Type", GetType(String))
+        dt.Columns.Add("Type", GetType(String))
         ' Values are positional in column order. The first value must convert to Integer.
         dt.Rows.Add(1, "Volvo", "House")
         dt.Rows.Add(2, "Peugeot", "Peugeot")
@@ -63,7 +63,7 @@ Partial Public Class Window1
                             </TableCell>
                         </TableRow>
                         <!-- Loop through the rows of a DataTable With Header Rows -->
-                        <%= From row As Object In dt.Rows.Cast(Of Object)() _
+                        <%= From row In dt.Rows _
                             Select <TableRow>
                                        <TableCell BorderBrush="Black" BorderThickness="1">
                                            <Paragraph TextAlignment="Center"><%= row(0) %></Paragraph>
@@ -88,9 +88,8 @@ Partial Public Class Window1
             Dim dtflowDoc As FlowDocument = DirectCast(XamlReader.Load(New XmlTextReader(New System.IO.StringReader(strDTXML))), FlowDocument)
             ReportDocCtrl.Document = dtflowDoc
         Catch pex As System.Windows.Markup.XamlParseException
-            Dim parseResult As MessageBoxResult
             ' When parsing fails, the message is the only output and no document is assigned.
-            parseResult = MessageBox.Show(pex.Message)
+            MessageBox.Show(pex.Message)
         End Try
 
     End Sub
@@ -129,7 +128,7 @@ Partial Public Class Window1
             </FlowDocument>
 
         ' A standalone literal is not inside the FlowDocument literal, so it declares the
-        ' presentation namespace itself; without it XamlReader would not recognize List.
+        ' presentation namespace itself.
         Dim CarList = _
             <List xmlns="http://schemas.microsoft.com/winfx/2006/xaml/presentation" MarkerStyle="Disc">
                 <%= From row In arrNameOfCars _
